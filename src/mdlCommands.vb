@@ -451,8 +451,9 @@ Module mdlCommands
     Public Function FTreadfromDevice(numOfWritingBytes As Integer) As Byte()
         Dim RecivedByteDataString2(50) As Byte
         Dim BytesReceived As UInt32
-        If (FTDI1.Read(RecivedByteDataString2, CType(numOfWritingBytes, UInt32), BytesReceived) <> FTDI.FT_STATUS.FT_OK) Then
-            FTErrorTrapper(FTDI.FT_STATUS.FT_OK)
+        Dim ftStatus As FTDI.FT_STATUS = FTDI1.Read(RecivedByteDataString2, CType(numOfWritingBytes, UInt32), BytesReceived)
+        If (ftStatus <> FTDI.FT_STATUS.FT_OK) Then
+            FTErrorTrapper(ftStatus)
         End If
 
         Return RecivedByteDataString2
@@ -465,13 +466,15 @@ Module mdlCommands
         ' Clears the transmit queue before writing so stale output is not sent ahead of this
         ' frame; a failed purge skips the write. The receive queue is left as it is, so unread
         ' bytes from an earlier reply would be read first.
-        If (FTDI1.Purge(FTDI.FT_PURGE.FT_PURGE_TX) <> FTDI.FT_STATUS.FT_OK) Then
+        ftStatus = FTDI1.Purge(FTDI.FT_PURGE.FT_PURGE_TX)
+        If (ftStatus <> FTDI.FT_STATUS.FT_OK) Then
             FTErrorTrapper(ftStatus)
             Exit Sub
         End If
 
 
-        If (FTDI1.Write(strBytesToSend, strBytesToSend.Length, BytesWritten) <> FTDI.FT_STATUS.FT_OK) Then
+        ftStatus = FTDI1.Write(strBytesToSend, strBytesToSend.Length, BytesWritten)
+        If (ftStatus <> FTDI.FT_STATUS.FT_OK) Then
             FTErrorTrapper(ftStatus)
 
         End If
@@ -489,7 +492,8 @@ Module mdlCommands
         'First open and reset 
         If (FTDI1.IsOpen = False) Then
             ' Runs only when the port is closed; an already open device is left as it is.
-            If (FTDI1.GetDeviceList(DeviceList) <> FTDI.FT_STATUS.FT_OK) Then
+            ftStatus = FTDI1.GetDeviceList(DeviceList)
+            If (ftStatus <> FTDI.FT_STATUS.FT_OK) Then
                 FTErrorTrapper(ftStatus)
                 Exit Sub
             Else
@@ -497,7 +501,8 @@ Module mdlCommands
                 If DeviceList.Count <> 0 Then
 
                     ' The device is found by its USB description, which must be exactly "MC_PLM".
-                    If (FTDI1.OpenByDescription("MC_PLM") <> FTDI.FT_STATUS.FT_OK) Then
+                    ftStatus = FTDI1.OpenByDescription("MC_PLM")
+                    If (ftStatus <> FTDI.FT_STATUS.FT_OK) Then
                         FTErrorTrapper(ftStatus)
                         Exit Sub
                     End If
@@ -505,7 +510,8 @@ Module mdlCommands
 
                     ' From here on a failing step closes the port again. This method only acts on
                     ' a closed port, so the next call repeats the whole sequence from opening.
-                    If (FTDI1.SetBaudRate(9600) <> FTDI.FT_STATUS.FT_OK) Then
+                    ftStatus = FTDI1.SetBaudRate(9600)
+                    If (ftStatus <> FTDI.FT_STATUS.FT_OK) Then
                         FTErrorTrapper(ftStatus)
                         If FTDI1.IsOpen = True Then
                             FTclose()
@@ -513,7 +519,8 @@ Module mdlCommands
                         Exit Sub
                     End If
 
-                    If (FTDI1.SetDataCharacteristics(FTDI.FT_DATA_BITS.FT_BITS_8, FTDI.FT_STOP_BITS.FT_STOP_BITS_1, FTDI.FT_PARITY.FT_PARITY_NONE) <> FTDI.FT_STATUS.FT_OK) Then
+                    ftStatus = FTDI1.SetDataCharacteristics(FTDI.FT_DATA_BITS.FT_BITS_8, FTDI.FT_STOP_BITS.FT_STOP_BITS_1, FTDI.FT_PARITY.FT_PARITY_NONE)
+                    If (ftStatus <> FTDI.FT_STATUS.FT_OK) Then
                         FTErrorTrapper(ftStatus)
                         If FTDI1.IsOpen = True Then
                             FTclose()
@@ -521,7 +528,8 @@ Module mdlCommands
                         Exit Sub
                     End If
 
-                    If (FTDI1.SetFlowControl(FTDI.FT_FLOW_CONTROL.FT_FLOW_NONE, &H0, &H0) <> FTDI.FT_STATUS.FT_OK) Then
+                    ftStatus = FTDI1.SetFlowControl(FTDI.FT_FLOW_CONTROL.FT_FLOW_NONE, &H0, &H0)
+                    If (ftStatus <> FTDI.FT_STATUS.FT_OK) Then
                         FTErrorTrapper(ftStatus)
                         If FTDI1.IsOpen = True Then
                             FTclose()
@@ -531,7 +539,8 @@ Module mdlCommands
                     ' The read timeout is 1000 ms. A silent device makes each read return after
                     ' that time with the buffer still zero, so the start-byte check fails and the
                     ' caller gets "ERROR".
-                    If (FTDI1.SetTimeouts(&H3E8, &H0) <> FTDI.FT_STATUS.FT_OK) Then
+                    ftStatus = FTDI1.SetTimeouts(&H3E8, &H0)
+                    If (ftStatus <> FTDI.FT_STATUS.FT_OK) Then
                         FTErrorTrapper(ftStatus)
                         If FTDI1.IsOpen = True Then
                             FTclose()
@@ -539,7 +548,8 @@ Module mdlCommands
                         Exit Sub
                     End If
                     ' Enables 0x7E as the event character and disables the error character.
-                    If (FTDI1.SetCharacters(&H7E, True, &H0, False) <> FTDI.FT_STATUS.FT_OK) Then
+                    ftStatus = FTDI1.SetCharacters(&H7E, True, &H0, False)
+                    If (ftStatus <> FTDI.FT_STATUS.FT_OK) Then
                         FTErrorTrapper(ftStatus)
                         If FTDI1.IsOpen = True Then
                             FTclose()
@@ -549,7 +559,8 @@ Module mdlCommands
 
                     ' Both queues are emptied last, so bytes from before the line settings took
                     ' effect are not read as a reply.
-                    If (FTDI1.Purge(FTDI.FT_PURGE.FT_PURGE_RX) <> FTDI.FT_STATUS.FT_OK) Then
+                    ftStatus = FTDI1.Purge(FTDI.FT_PURGE.FT_PURGE_RX)
+                    If (ftStatus <> FTDI.FT_STATUS.FT_OK) Then
                         FTErrorTrapper(ftStatus)
                         If FTDI1.IsOpen = True Then
                             FTclose()
@@ -557,7 +568,8 @@ Module mdlCommands
                         Exit Sub
                     End If
 
-                    If (FTDI1.Purge(FTDI.FT_PURGE.FT_PURGE_TX) <> FTDI.FT_STATUS.FT_OK) Then
+                    ftStatus = FTDI1.Purge(FTDI.FT_PURGE.FT_PURGE_TX)
+                    If (ftStatus <> FTDI.FT_STATUS.FT_OK) Then
                         FTErrorTrapper(ftStatus)
                         If FTDI1.IsOpen = True Then
                             FTclose()
@@ -574,7 +586,8 @@ Module mdlCommands
     Public Sub FTresetDevice()
         Dim ftStatus As FTDI.FT_STATUS = FTDI.FT_STATUS.FT_OK
 
-        If (FTDI1.ResetDevice() <> FTDI.FT_STATUS.FT_OK) Then
+        ftStatus = FTDI1.ResetDevice()
+        If (ftStatus <> FTDI.FT_STATUS.FT_OK) Then
             FTErrorTrapper(ftStatus)
 
         End If
@@ -584,7 +597,8 @@ Module mdlCommands
     Public Sub FTclose()
         Dim ftStatus As FTDI.FT_STATUS = FTDI.FT_STATUS.FT_OK
 
-        If (FTDI1.Close() <> FTDI.FT_STATUS.FT_OK) Then
+        ftStatus = FTDI1.Close()
+        If (ftStatus <> FTDI.FT_STATUS.FT_OK) Then
             FTErrorTrapper(ftStatus)
 
         End If

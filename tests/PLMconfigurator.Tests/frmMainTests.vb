@@ -49,10 +49,13 @@ Public Class frmMainTests
     End Sub
 
     <Fact>
-    Public Sub ResetThenDisconnectClosesTheChip()
+    Public Sub ResetThenDisconnectClosesTheChipAndAnotherDisconnectShowsTheDriverError()
         form.btnConnect.PerformClick()
         form.btnReset.PerformClick()
         form.btnDisconnect.PerformClick()
         Assert.False(FTDI1.IsOpen)
+
+        form.btnDisconnect.PerformClick()
+        Assert.Equal("FTDI Device not Opened", form.tsslMessages.Text)
     End Sub
 End Class
