@@ -59,7 +59,7 @@ Public Class checkCRC
 
 
         ''' <summary>
-        ''' Same algorithm on Asc codes; each code must be 0–255 or CByte throws. Empty text gives
+        ''' Same algorithm on the text's code page 1252 bytes, the frames' encoding. Empty text gives
         ''' zeros.
         ''' </summary>
         Public Sub CheckCRC(ByVal SerialBuffer As String)
@@ -73,7 +73,7 @@ Public Class checkCRC
             length = Len(SerialBuffer)
 
             For i = 1 To length
-                CRCHigh = CByte(CRCHigh Xor Asc(Mid(SerialBuffer, i, 1)))
+                CRCHigh = CByte(CRCHigh Xor System.Text.Encoding.GetEncoding(1252).GetBytes(Mid(SerialBuffer, i, 1))(0))
                 For Bit = 1 To 8
 
                     Cy = CByte(CRCLow And 1)

@@ -10,7 +10,7 @@ Public Class frmMain
     End Sub
 
     Private Sub btnSetSettings_Click(sender As Object, e As EventArgs) Handles btnSetSettings.Click
-        tsslMessages.Text = SetSettings(Chr(nudTopic.Value) & txtSettings.Text)
+        tsslMessages.Text = SetSettings(Chr1252(nudTopic.Value) & txtSettings.Text)
     End Sub
 
     Private Sub btnGetLineSettings_Click(sender As Object, e As EventArgs) Handles btnGetLineSettings.Click

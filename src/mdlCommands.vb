@@ -7,11 +7,11 @@ Imports FTD2XX_NET
 ''' </summary>
 Module mdlCommands
     ''' <summary>
-    ''' START_BYTES_ARRAY and START_BYTES hold the same three bytes and must be changed together;
-    ''' replies are compared with START_BYTES.
+    ''' START_BYTES holds the three bytes of START_BYTES_ARRAY as code page 1252 text; replies are
+    ''' compared with START_BYTES.
     ''' </summary>
     Public START_BYTES_ARRAY() As Byte = {1, 85, 170}
-    Public START_BYTES As String = Chr(1) & "U" & Chr(170)
+    Public START_BYTES As String = Encoding.GetEncoding(1252).GetString(START_BYTES_ARRAY)
 
     'Board constants for Function Settinig
     Public Const RESET_BOARD As Long = 1
@@ -101,6 +101,14 @@ Module mdlCommands
 
     Public boolWaitingForEvent As Boolean
 
+    ''' <summary>
+    ''' The character of CharCode in code page 1252, the frames' encoding; Chr and Asc follow the
+    ''' system code page instead.
+    ''' </summary>
+    Public Function Chr1252(ByVal CharCode As Byte) As String
+        Return Encoding.GetEncoding(1252).GetString({CharCode})
+    End Function
+
     Public Function DevicePresent() As String
         Dim BytesToWrite(9) As Byte
         Dim BytesToRead(50) As Byte
@@ -120,11 +128,10 @@ Module mdlCommands
 
         ' The checksum goes low byte first. The request is 3 start bytes, 4 header bytes and 2
         ' checksum bytes, 9 in all.
-        DevicePresentMessage = DevicePresentMessage & Chr(Crc16ictt.CRCLow) & Chr(Crc16ictt.CRCHigh)
+        DevicePresentMessage = DevicePresentMessage & Chr1252(Crc16ictt.CRCLow) & Chr1252(Crc16ictt.CRCHigh)
 
         ' Each character has to become exactly one byte so that the frame length and checksum line
-        ' up. Chr takes values above 127 from the system code page, while this encoding is fixed
-        ' at 1252.
+        ' up, so bytes above 127 go through Chr1252 and this encoding is fixed at 1252 too.
         FTsendtoDevice(System.Text.Encoding.GetEncoding(1252).GetBytes(DevicePresentMessage))
 
         BytesToRead = FTreadfromDevice(9)
@@ -153,7 +160,7 @@ Module mdlCommands
 
         ' In the 9-byte reply the header sits at indexes 3 to 6, the low checksum byte at 7 and
         ' the high byte at 8.
-        If RecivedDataString.Substring(7, 1) <> Chr(Crc16ictt.CRCLow) Then
+        If RecivedDataString.Substring(7, 1) <> Chr1252(Crc16ictt.CRCLow) Then
             boolDeviceConnected = False
             DevicePresent = "ERROR"
             Exit Function
@@ -161,7 +168,7 @@ Module mdlCommands
 
         Dim DatalenghtInMessage As String = Len(RecivedDataString)
         'check the CRCHigh
-        If RecivedDataString.Substring(8, 1) <> Chr(Crc16ictt.CRCHigh) Then
+        If RecivedDataString.Substring(8, 1) <> Chr1252(Crc16ictt.CRCHigh) Then
             boolDeviceConnected = False
             DevicePresent = "ERROR"
             Exit Function
@@ -188,11 +195,11 @@ Module mdlCommands
         SettingMessage = SettingMessage & Chr(GET_CONFIGURATION)
         SettingMessage = SettingMessage & Chr(0)
         SettingMessage = SettingMessage & Chr(1)
-        SettingMessage = SettingMessage & CStr(Chr(topicNumOfCharger))
+        SettingMessage = SettingMessage & CStr(Chr1252(topicNumOfCharger))
 
         Crc16ictt.CheckCRC(Mid(SettingMessage, 4))
 
-        SettingMessage = SettingMessage & Chr(Crc16ictt.CRCLow) & Chr(Crc16ictt.CRCHigh)
+        SettingMessage = SettingMessage & Chr1252(Crc16ictt.CRCLow) & Chr1252(Crc16ictt.CRCHigh)
         FTsendtoDevice(System.Text.Encoding.GetEncoding(1252).GetBytes(SettingMessage))
 
         ' 17 = 3 start bytes + 4 header bytes + 8 data bytes + 2 checksum bytes.
@@ -218,7 +225,7 @@ Module mdlCommands
         'Check the CRCLow
         Crc16ictt.CheckCRC(RecivedDataString.Substring(3, 12))
 
-        If RecivedDataString.Substring(15, 1) <> Chr(Crc16ictt.CRCLow) Then
+        If RecivedDataString.Substring(15, 1) <> Chr1252(Crc16ictt.CRCLow) Then
             boolDeviceConnected = False
             GetSettings = "ERROR"
 
@@ -227,7 +234,7 @@ Module mdlCommands
 
         Dim DatalenghtInMessage As String = Len(RecivedDataString)
         'check the CRCHigh
-        If RecivedDataString.Substring(16, 1) <> Chr(Crc16ictt.CRCHigh) Then
+        If RecivedDataString.Substring(16, 1) <> Chr1252(Crc16ictt.CRCHigh) Then
             boolDeviceConnected = False
             GetSettings = "ERROR"
             Exit Function
@@ -263,7 +270,7 @@ Module mdlCommands
         SettingMessage = SettingMessage & topicSetting
         Crc16ictt.CheckCRC(Mid(SettingMessage, 4))
 
-        SettingMessage = SettingMessage & Chr(Crc16ictt.CRCLow) & Chr(Crc16ictt.CRCHigh)
+        SettingMessage = SettingMessage & Chr1252(Crc16ictt.CRCLow) & Chr1252(Crc16ictt.CRCHigh)
         FTsendtoDevice(System.Text.Encoding.GetEncoding(1252).GetBytes(SettingMessage))
 
         BytesToRead = FTreadfromDevice(9)
@@ -289,7 +296,7 @@ Module mdlCommands
         'Check the CRCLow
         Crc16ictt.CheckCRC(RecivedDataString.Substring(3, 4))
 
-        If RecivedDataString.Substring(7, 1) <> Chr(Crc16ictt.CRCLow) Then
+        If RecivedDataString.Substring(7, 1) <> Chr1252(Crc16ictt.CRCLow) Then
             boolDeviceConnected = False
             SetSettings = "ERROR"
 
@@ -298,7 +305,7 @@ Module mdlCommands
 
         Dim DatalenghtInMessage As String = Len(RecivedDataString)
         'check the CRCHigh
-        If RecivedDataString.Substring(8, 1) <> Chr(Crc16ictt.CRCHigh) Then
+        If RecivedDataString.Substring(8, 1) <> Chr1252(Crc16ictt.CRCHigh) Then
             boolDeviceConnected = False
             SetSettings = "ERROR"
 
@@ -328,7 +335,7 @@ Module mdlCommands
 
         Crc16ictt.CheckCRC(Mid(SettingMessage, 4))
 
-        SettingMessage = SettingMessage & Chr(Crc16ictt.CRCLow) & Chr(Crc16ictt.CRCHigh)
+        SettingMessage = SettingMessage & Chr1252(Crc16ictt.CRCLow) & Chr1252(Crc16ictt.CRCHigh)
         FTsendtoDevice(System.Text.Encoding.GetEncoding(1252).GetBytes(SettingMessage))
 
         BytesToRead = FTreadfromDevice(9)
@@ -355,7 +362,7 @@ Module mdlCommands
         'Check the CRCLow
         Crc16ictt.CheckCRC(RecivedDataString.Substring(3, 4))
 
-        If RecivedDataString.Substring(7, 1) <> Chr(Crc16ictt.CRCLow) Then
+        If RecivedDataString.Substring(7, 1) <> Chr1252(Crc16ictt.CRCLow) Then
             boolDeviceConnected = False
             SetLineSettings = "ERROR"
 
@@ -364,7 +371,7 @@ Module mdlCommands
 
         Dim DatalenghtInMessage As String = Len(RecivedDataString)
         'check the CRCHigh
-        If RecivedDataString.Substring(8, 1) <> Chr(Crc16ictt.CRCHigh) Then
+        If RecivedDataString.Substring(8, 1) <> Chr1252(Crc16ictt.CRCHigh) Then
             boolDeviceConnected = False
             SetLineSettings = "ERROR"
 
@@ -393,7 +400,7 @@ Module mdlCommands
 
         Crc16ictt.CheckCRC(Mid(SettingMessage, 4))
 
-        SettingMessage = SettingMessage & Chr(Crc16ictt.CRCLow) & Chr(Crc16ictt.CRCHigh)
+        SettingMessage = SettingMessage & Chr1252(Crc16ictt.CRCLow) & Chr1252(Crc16ictt.CRCHigh)
         FTsendtoDevice(System.Text.Encoding.GetEncoding(1252).GetBytes(SettingMessage))
 
         ' 13 = 3 start bytes + 4 header bytes + 4 data bytes + 2 checksum bytes.
@@ -420,7 +427,7 @@ Module mdlCommands
         'Check the CRCLow
         Crc16ictt.CheckCRC(RecivedDataString.Substring(3, 8))
 
-        If RecivedDataString.Substring(11, 1) <> Chr(Crc16ictt.CRCLow) Then
+        If RecivedDataString.Substring(11, 1) <> Chr1252(Crc16ictt.CRCLow) Then
             boolDeviceConnected = False
             GetLineSettings = "ERROR"
 
@@ -429,7 +436,7 @@ Module mdlCommands
 
         Dim DatalenghtInMessage As String = Len(RecivedDataString)
         'check the CRCHigh
-        If RecivedDataString.Substring(12, 1) <> Chr(Crc16ictt.CRCHigh) Then
+        If RecivedDataString.Substring(12, 1) <> Chr1252(Crc16ictt.CRCHigh) Then
             boolDeviceConnected = False
             GetLineSettings = "ERROR"
 

@@ -21,19 +21,26 @@ Public Class frmMainTests
 
     <Fact>
     Public Sub SettingsAreWrittenAndReadBackAndAShortEntryFails()
-        form.btnConnect.PerformClick()
-        form.nudTopic.Value = 3
-        form.txtSettings.Text = "ABCDEFGH"
-        form.btnSetSettings.PerformClick()
-        Assert.Equal("OK", form.tsslMessages.Text)
-        form.txtSettings.Text = ""
-        form.btnGetSettings.PerformClick()
-        Assert.Equal("ABCDEFGH", form.txtSettings.Text)
-        Assert.Equal("OK", form.tsslMessages.Text)
+        ' Frames stay in code page 1252 where the system code page is another.
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ru-RU")
+        Try
+            form.btnConnect.PerformClick()
+            form.nudTopic.Value = 200
+            form.txtSettings.Text = "ÀBCDEFGH"
+            form.btnSetSettings.PerformClick()
+            Assert.Equal("OK", form.tsslMessages.Text)
+            form.txtSettings.Text = ""
+            form.btnGetSettings.PerformClick()
+            Assert.Equal("ÀBCDEFGH", form.txtSettings.Text)
+            Assert.Equal("OK", form.tsslMessages.Text)
 
-        form.txtSettings.Text = "ABCDE"
-        form.btnSetSettings.PerformClick()
-        Assert.Equal("ERROR", form.tsslMessages.Text)
+            form.txtSettings.Text = "ABCDE"
+            form.btnSetSettings.PerformClick()
+            Assert.Equal("ERROR", form.tsslMessages.Text)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     <Fact>
