@@ -470,10 +470,10 @@ Module mdlCommands
         Dim BytesWritten As UInt32
         Dim ftStatus As FTDI.FT_STATUS = FTDI.FT_STATUS.FT_OK
 
-        ' Clears the transmit queue before writing so stale output is not sent ahead of this
-        ' frame; a failed purge skips the write. The receive queue is left as it is, so unread
-        ' bytes from an earlier reply would be read first.
-        ftStatus = FTDI1.Purge(FTDI.FT_PURGE.FT_PURGE_TX)
+        ' Clears both queues before writing so stale output is not sent ahead of this frame and
+        ' unread bytes from an earlier reply are not read as this one's; a failed purge skips the
+        ' write.
+        ftStatus = FTDI1.Purge(FTDI.FT_PURGE.FT_PURGE_RX Or FTDI.FT_PURGE.FT_PURGE_TX)
         If (ftStatus <> FTDI.FT_STATUS.FT_OK) Then
             FTErrorTrapper(ftStatus)
             Exit Sub
