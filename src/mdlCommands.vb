@@ -110,7 +110,6 @@ Module mdlCommands
     End Function
 
     Public Function DevicePresent() As String
-        Dim BytesToWrite(9) As Byte
         Dim BytesToRead(50) As Byte
         Dim DevicePresentMessage As String = START_BYTES
         Dim RecivedDataString As String
@@ -166,7 +165,6 @@ Module mdlCommands
             Exit Function
         End If
 
-        Dim DatalenghtInMessage As String = Len(RecivedDataString)
         'check the CRCHigh
         If RecivedDataString.Substring(8, 1) <> Chr1252(Crc16ictt.CRCHigh) Then
             boolDeviceConnected = False
@@ -185,7 +183,6 @@ Module mdlCommands
     ''' or "ERROR".
     ''' </summary>
     Public Function GetSettings(ByVal topicNumOfCharger As Byte) As String
-        Dim BytesToWrite(10) As Byte
         Dim BytesToRead(50) As Byte
         Dim SettingMessage As String = START_BYTES
         Dim RecivedDataString As String
@@ -232,7 +229,6 @@ Module mdlCommands
             Exit Function
         End If
 
-        Dim DatalenghtInMessage As String = Len(RecivedDataString)
         'check the CRCHigh
         If RecivedDataString.Substring(16, 1) <> Chr1252(Crc16ictt.CRCHigh) Then
             boolDeviceConnected = False
@@ -254,7 +250,6 @@ Module mdlCommands
     ''' </summary>
     Public Function SetSettings(ByVal topicSetting As String) As String
 
-        Dim BytesToWrite(10) As Byte
         Dim BytesToRead(50) As Byte
         Dim SettingMessage As String = START_BYTES
         Dim RecivedDataString As String
@@ -303,7 +298,6 @@ Module mdlCommands
             Exit Function
         End If
 
-        Dim DatalenghtInMessage As String = Len(RecivedDataString)
         'check the CRCHigh
         If RecivedDataString.Substring(8, 1) <> Chr1252(Crc16ictt.CRCHigh) Then
             boolDeviceConnected = False
@@ -320,7 +314,6 @@ Module mdlCommands
 
     Public Function SetLineSettings(ByVal topicSetting As String) As String
 
-        Dim BytesToWrite(10) As Byte
         Dim BytesToRead(50) As Byte
         Dim SettingMessage As String = START_BYTES
         Dim RecivedDataString As String
@@ -369,7 +362,6 @@ Module mdlCommands
             Exit Function
         End If
 
-        Dim DatalenghtInMessage As String = Len(RecivedDataString)
         'check the CRCHigh
         If RecivedDataString.Substring(8, 1) <> Chr1252(Crc16ictt.CRCHigh) Then
             boolDeviceConnected = False
@@ -386,7 +378,6 @@ Module mdlCommands
 
     Public Function GetLineSettings() As String
 
-        Dim BytesToWrite(10) As Byte
         Dim BytesToRead(50) As Byte
         Dim SettingMessage As String = START_BYTES
         Dim RecivedDataString As String
@@ -434,7 +425,6 @@ Module mdlCommands
             Exit Function
         End If
 
-        Dim DatalenghtInMessage As String = Len(RecivedDataString)
         'check the CRCHigh
         If RecivedDataString.Substring(12, 1) <> Chr1252(Crc16ictt.CRCHigh) Then
             boolDeviceConnected = False
@@ -618,9 +608,7 @@ Module mdlCommands
     ''' thread.
     ''' </summary>
     Public Sub FTErrorTrapper(ByVal ErrorNum As FTDI.FT_STATUS)
-        Dim ftStatus As FTDI.FT_STATUS
-        ftStatus = ErrorNum
-        Select Case ftStatus
+        Select Case ErrorNum
             Case FTDI.FT_STATUS.FT_DEVICE_NOT_FOUND
                 frmMain.tsslMessages.Text = "FTDI Device not Found"
 
