@@ -25,15 +25,15 @@ Public Class ByteArrayCRC
         length = SerialBuffer.Length
 
         For i = 0 To length - 1
-            CRCHigh = CRCHigh Xor CByte(SerialBuffer(i))
+            CRCHigh = CRCHigh Xor SerialBuffer(i)
             For Bit = 1 To 8
                 ' Cy and Cx must be read before shifting: Cy carries into CRCHigh bit 7, and Cx
                 ' selects the XOR.
-                Cy = CByte(CRCLow And CByte(1))
+                Cy = CRCLow And CByte(1)
                 CRCLow = CRCLow \ CByte(2)
 
                 Dim Cx As Byte
-                Cx = CByte(CRCHigh And CByte(1))
+                Cx = CRCHigh And CByte(1)
 
                 CRCHigh = CRCHigh \ CByte(2)
                 If Cy Then CRCHigh = CRCHigh Or CByte(&H80)
@@ -73,7 +73,7 @@ Public Class checkCRC
             length = Len(SerialBuffer)
 
             For i = 1 To length
-                CRCHigh = CByte(CRCHigh Xor System.Text.Encoding.GetEncoding(1252).GetBytes(Mid(SerialBuffer, i, 1))(0))
+                CRCHigh = CRCHigh Xor System.Text.Encoding.GetEncoding(1252).GetBytes(Mid(SerialBuffer, i, 1))(0)
                 For Bit = 1 To 8
 
                     Cy = CByte(CRCLow And 1)

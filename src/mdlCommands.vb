@@ -192,7 +192,7 @@ Module mdlCommands
         SettingMessage = SettingMessage & Chr(GET_CONFIGURATION)
         SettingMessage = SettingMessage & Chr(0)
         SettingMessage = SettingMessage & Chr(1)
-        SettingMessage = SettingMessage & CStr(Chr1252(topicNumOfCharger))
+        SettingMessage = SettingMessage & Chr1252(topicNumOfCharger)
 
         Crc16ictt.CheckCRC(Mid(SettingMessage, 4))
 
