@@ -441,19 +441,19 @@ Module mdlCommands
     End Function
 
     ''' <summary>
-    ''' Reads up to numOfWritingBytes bytes into a 51-byte buffer and always returns the whole
+    ''' Reads up to numOfBytesToRead bytes into a 51-byte buffer and always returns the whole
     ''' buffer. Bytes past those received stay zero, so callers always see a length of 51 whatever
     ''' arrived, and no caller may ask for more than 51.
     ''' </summary>
-    Public Function FTreadfromDevice(numOfWritingBytes As Integer) As Byte()
-        Dim RecivedByteDataString2(50) As Byte
+    Public Function FTreadfromDevice(numOfBytesToRead As Integer) As Byte()
+        Dim RecivedBytes(50) As Byte
         Dim BytesReceived As UInt32
-        Dim ftStatus As FTDI.FT_STATUS = FTDI1.Read(RecivedByteDataString2, CType(numOfWritingBytes, UInt32), BytesReceived)
+        Dim ftStatus As FTDI.FT_STATUS = FTDI1.Read(RecivedBytes, CType(numOfBytesToRead, UInt32), BytesReceived)
         If (ftStatus <> FTDI.FT_STATUS.FT_OK) Then
             FTErrorTrapper(ftStatus)
         End If
 
-        Return RecivedByteDataString2
+        Return RecivedBytes
     End Function
 
     Public Sub FTsendtoDevice(strBytesToSend As Byte())
